@@ -9,11 +9,14 @@ PORT=${PORT:-8080}
 FCGI_PORT=${FCGI_PORT:-$((PORT + 1))}
 SITE=${SITE:-$ROOT/site}
 RUN=$SITE.run
+# The stand-in database: role and database named as the page's SQLLoginName and DatabaseName defaults.
+DB_PASSWORD=${DB_PASSWORD:-Setup-Wizard-1}
 
 if [ "${1:-}" = stop ]; then
     [ -f "$RUN/nginx.pid" ] && nginx -c "$RUN/nginx.conf" -s stop 2>/dev/null || true
     [ -f "$RUN/fastcgi.pid" ] && kill "$(cat "$RUN/fastcgi.pid")" 2>/dev/null || true
-    rm -f "$RUN/nginx.pid" "$RUN/fastcgi.pid"
+    [ -f "$RUN/postgresql-started" ] && pg_ctlcluster $(cat "$RUN/postgresql-started") stop || true
+    rm -f "$RUN/nginx.pid" "$RUN/fastcgi.pid" "$RUN/postgresql-started"
     exit 0
 fi
 
@@ -21,15 +24,29 @@ need=()
 command -v mono >/dev/null || need+=(mono-complete)
 command -v fastcgi-mono-server4 >/dev/null || need+=(mono-fastcgi-server4)
 command -v nginx >/dev/null || need+=(nginx-light)
+ls /usr/lib/postgresql/*/bin/postgres >/dev/null 2>&1 || need+=(postgresql)
 if [ ${#need[@]} -gt 0 ]; then
     apt-get update
     DEBIAN_FRONTEND=noninteractive apt-get install -y "${need[@]}"
 fi
 
+"$0" stop
+mkdir -p "$RUN/tmp"
+read -r pg_version pg_cluster _ pg_status _ < <(pg_lsclusters -h | head -n 1)
+if [ "$pg_status" != online ]; then
+    pg_ctlcluster "$pg_version" "$pg_cluster" start
+    echo "$pg_version $pg_cluster" > "$RUN/postgresql-started"
+fi
+as_postgres() { runuser -u postgres -- psql -q -v ON_ERROR_STOP=1 "$@"; }
+[ -n "$(as_postgres -tA -c "SELECT 1 FROM pg_roles WHERE rolname = 'passwordstate_user'")" ] || as_postgres -c "CREATE ROLE passwordstate_user LOGIN"
+echo "ALTER ROLE passwordstate_user PASSWORD :'password';" | as_postgres -v password="$DB_PASSWORD"
+[ -n "$(as_postgres -tA -c "SELECT 1 FROM pg_database WHERE datname = 'passwordstate'")" ] || as_postgres -c "CREATE DATABASE passwordstate OWNER passwordstate_user"
+PGPASSWORD=$DB_PASSWORD psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U passwordstate_user -d passwordstate -f stubs/schema.sql
+
 dotnet build src/App.vbproj -nologo -v q
 npm ci --no-audit --no-fund --silent
 
-mkdir -p "$SITE/setup" "$SITE/App_JScript" "$RUN/tmp"
+mkdir -p "$SITE/setup" "$SITE/App_JScript"
 cp -r src/bin src/App_Themes src/images "$SITE/"
 cp src/setup/databasesettings_ha.aspx "$SITE/setup/"
 cp node_modules/jquery/jquery.min.js "$SITE/App_JScript/jquery-1.9.1.min.js"
@@ -61,7 +78,6 @@ http {
 }
 CONF
 
-"$0" stop
 nohup fastcgi-mono-server4 --applications=/:"$SITE" --socket=tcp:127.0.0.1:"$FCGI_PORT" >"$RUN/fastcgi.log" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 nginx -c "$RUN/nginx.conf"

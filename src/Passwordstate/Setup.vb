@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.IO
 
 Namespace Passwordstate

@@ -40,13 +40,13 @@
         //1. They have included the server name and instance name in the InstanceName field i.e. HostName\SQLExpress
         //2. They have not specified a domain account for SQLLoginName
         //3. That they have entered the SQLLoginName of passwordstate_user - some customers where getting confused by the documentation
-        var InstanceName = document.getElementById('InstanceName2').value;
+        var InstanceName = document.getElementById('InstanceName').value;
         if (InstanceName.indexOf('\\') != -1) {
             alert('It appears you may have specified both the Server host name and Instance Name in the "Instance Name" field.\nPlease only specify the instance name here e.g. SQLEXPRESS.')
             return false;
         }
 
-        var SQLLoginName = document.getElementById('SQLLoginName2').value;
+        var SQLLoginName = document.getElementById('SQLLoginName').value;
         if (SQLLoginName.indexOf('\\') != -1) {
             alert('It appears you may have specified a Windows Domain account for the "SQL Login Name" field.\nPlease only specify an SQL Account here e.g. the sa account.')
             return false;
