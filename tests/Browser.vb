@@ -12,7 +12,7 @@ Public Class Browser
     Public Shared ReadOnly WebConfigPath As String = Path.Combine(Environment.GetEnvironmentVariable("SITE_DIR"), "web.config")
     Public Shared ReadOnly DbPassword As String = Environment.GetEnvironmentVariable("DB_PASSWORD")
 
-    Private ReadOnly client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False})
+    Private ReadOnly client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False}) With {.Timeout = TimeSpan.FromSeconds(5)}
     Public Property Status As HttpStatusCode
     Public Property Location As String
     Public Property Html As String = ""
@@ -54,11 +54,24 @@ Public Class Browser
         Return Regex.Match(Html, "<span id=""StatusLabel""[^>]*>([^<]*)</span>").Groups(1).Value
     End Function
 
-    ''' <summary>Waits for the site to answer the page as expected, e.g. after its web.config changed and it restarted.</summary>
+    ''' <summary>Puts the site's web.config back and waits for the site to answer the page again.</summary>
+    Public Shared Sub RestoreWebConfig(original As String)
+        File.WriteAllText(WebConfigPath, original)
+        WaitFor(HttpStatusCode.OK)
+    End Sub
+
+    ''' <summary>Waits for the site to answer the page as expected three times running: after its web.config changed,
+    ''' Mono restarts it, and a request that meets the restart gets a 502, a cut answer or none.</summary>
     Public Shared Sub WaitFor(expected As HttpStatusCode)
-        For i = 1 To 60
-            If New Browser().Open().Status = expected Then Return
-            Thread.Sleep(1000)
+        Dim running = 0
+        For i = 1 To 120
+            Try
+                running = If(New Browser().Open().Status = expected, running + 1, 0)
+            Catch ex As Exception When TypeOf ex Is TaskCanceledException OrElse TypeOf ex Is HttpRequestException
+                running = 0
+            End Try
+            If running = 3 Then Return
+            Thread.Sleep(500)
         Next
         Throw New TimeoutException("The page did not answer " & expected.ToString())
     End Sub

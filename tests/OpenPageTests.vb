@@ -26,8 +26,7 @@ Public Class OpenPageTests
             Browser.WaitFor(HttpStatusCode.Found)
             Assert.Equal("/setup/setupstage.aspx", New Browser().Open().Location)
         Finally
-            File.WriteAllText(Browser.WebConfigPath, original)
-            Browser.WaitFor(HttpStatusCode.OK)
+            Browser.RestoreWebConfig(original)
         End Try
     End Sub
 
