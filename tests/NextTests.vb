@@ -55,4 +55,18 @@ Public Class NextTests
         Assert.Contains("alert(""Please specify values for Required Fields."");", page.Html)
     End Sub
 
+    <Fact>
+    Public Sub ShowsAWebConfigWriteErrorAndStaysOnThePage()
+        Dim page = TestConnection()
+        Process.Start("chattr", {"+i", Browser.WebConfigPath}).WaitForExit() ' read-only, even for root
+        Try
+            ClickNext(page)
+        Finally
+            Process.Start("chattr", {"-i", Browser.WebConfigPath}).WaitForExit()
+        End Try
+
+        Assert.Equal(HttpStatusCode.OK, page.Status)
+        Assert.Contains("alert(""An error has occurred modifying the web.config file. Error = ", page.Html)
+    End Sub
+
 End Class

@@ -65,13 +65,13 @@ Partial Public Class setup_databasesettings_ha
 
         Passwordstate.Setup.UpdateInstallLogFile("Next button on Database Settings page clicked.")
 
-        ModifyWebConfigFile()
+        If Not ModifyWebConfigFile() Then Exit Sub
 
         Response.Redirect("setupcomplete_ha.aspx") ' need to redirect after, senarios where a redirect is not actually being called, then the wrong web.config gets copied over
 
     End Sub
 
-    Sub ModifyWebConfigFile()
+    Function ModifyWebConfigFile() As Boolean
 
         Dim strWebConfigFileName As String = ""
         Dim strFileContents As String = ""
@@ -128,13 +128,15 @@ Partial Public Class setup_databasesettings_ha
 
             ' Write new updated values into web.config file
             WriteTextFile("/web.config", newWebConfigFileContents)
+            Return True
 
         Catch ex As Exception
             RadAjaxManager1.Alert("An error has occurred modifying the web.config file. Error = " + ex.Message.ToString())
+            Return False
         End Try
 
 
-    End Sub
+    End Function
 
     Private Sub TestConnectionButton_Click(sender As Object, e As EventArgs) Handles TestConnectionButton.Click
         TestDatabaseConnection()
@@ -195,13 +197,16 @@ Partial Public Class setup_databasesettings_ha
         End If
 
         Dim objOLEDBConnection As New OleDb.OleDbConnection(strConnectionString)
-        objOLEDBConnection.Open()
+        Try
+            objOLEDBConnection.Open()
 
-        Dim sqlCmd1 As New OleDb.OleDbCommand(strSQLScript, objOLEDBConnection)
-        sqlCmd1.ExecuteNonQuery()
+            Dim sqlCmd1 As New OleDb.OleDbCommand(strSQLScript, objOLEDBConnection)
+            sqlCmd1.ExecuteNonQuery()
 
-        sqlCmd1.Dispose()
-        objOLEDBConnection.Dispose()
+            sqlCmd1.Dispose()
+        Finally
+            objOLEDBConnection.Dispose()
+        End Try
 
     End Sub
 
