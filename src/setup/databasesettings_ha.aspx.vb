@@ -210,7 +210,7 @@ Partial Public Class setup_databasesettings_ha
 
     End Sub
 
-    Private Sub AccountType_TextChanged(sender As Object, e As EventArgs) Handles AccountType.SelectedIndexChanged
+    Private Sub AccountType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles AccountType.SelectedIndexChanged
 
         If AccountType.SelectedValue = "SQL" Then
             Password.Enabled = True
